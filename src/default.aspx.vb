@@ -32,7 +32,7 @@ Partial Class streaming_v_Default
         ' Clearing the resolver stops the loader from fetching external DTDs or entities that the
         ' file references.
         movieList.XmlResolver = Nothing
-        movieList.Load(Me.Page.MapPath("\config\movie.xml"))
+        movieList.Load(Me.Page.MapPath("/config/movie.xml"))
         counter = movieList.SelectSingleNode("MovieList").SelectNodes("movie").Count
     End Sub
 
@@ -45,11 +45,11 @@ Partial Class streaming_v_Default
         Dim imgPath, movieLink, releaseDate, movieTitle As String
 
         For i As Integer = 0 To counter - 1
-            imgPath = movieList.SelectSingleNode("MovieList").SelectNodes("movie")(i).Attributes.Item("img").Value
+            imgPath = movieList.SelectSingleNode("MovieList").SelectNodes("movie")(i).Attributes.ItemOf("img").Value
             ' Backslashes become forward slashes so Windows-style paths work as URL paths.
-            movieLink = movieList.SelectSingleNode("MovieList").SelectNodes("movie")(i).Attributes.Item("path").Value.Replace("\", "/")
-            releaseDate = movieList.SelectSingleNode("MovieList").SelectNodes("movie")(i).Attributes.Item("release").Value
-            movieTitle = movieList.SelectSingleNode("MovieList").SelectNodes("movie")(i).Attributes.Item("name").Value
+            movieLink = movieList.SelectSingleNode("MovieList").SelectNodes("movie")(i).Attributes.ItemOf("path").Value.Replace("\", "/")
+            releaseDate = movieList.SelectSingleNode("MovieList").SelectNodes("movie")(i).Attributes.ItemOf("release").Value
+            movieTitle = movieList.SelectSingleNode("MovieList").SelectNodes("movie")(i).Attributes.ItemOf("name").Value
             ' Replace swaps every occurrence, so all four __Link placeholders get the same URL.
             Response.Write(movieListDiv.Replace("__Link", "/access_res_movie/" & movieLink).Replace("__ImgPath", "/res/" & imgPath).Replace("__Title", movieTitle).Replace("__Release", releaseDate))
 
